@@ -2563,7 +2563,7 @@ Public Class WYSIWYGEditor
         End If
 
         If btnYoutubeVideo = False Then
-            ctrlspace += "oEdit_" & Me.UniqueID & ".btnYoutubeVideo=true;"
+            ctrlspace += "oEdit_" & Me.UniqueID & ".btnYoutubeVideo=false;"
         End If
 
         ' From here on, buttons that are off by default are written only when turned on.
