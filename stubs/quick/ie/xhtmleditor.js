@@ -1,0 +1,1 @@
+../../innovaeditor.js
