@@ -17,12 +17,16 @@ Class ButtonsListEditor
 
             If Not (editorService Is Nothing) Then
                  
-                Dim toolbar As WYSIWYGEditor = DirectCast(context.Instance, WYSIWYGEditor)
+                ' The instance is the editor in its own grid, or an ISGroup in the tab builder's grid,
+                ' which offers no custom buttons.
+                Dim toolbar As WYSIWYGEditor = TryCast(context.Instance, WYSIWYGEditor)
                 Dim names As New ArrayList()
 
-                For Each b As CustomButton In toolbar.ToolbarCustomButtons
-                    names.Add(b.Name)
-                Next
+                If toolbar IsNot Nothing Then
+                    For Each b As CustomButton In toolbar.ToolbarCustomButtons
+                        names.Add(b.Name)
+                    Next
+                End If
 
                 Dim fbl As New FrmButtonList()
                 fbl.StartPosition = FormStartPosition.CenterParent
