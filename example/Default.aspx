@@ -31,7 +31,7 @@
                 <bf:Param Name="Full Name" Value="{%full_name%}" />
             </CustomTags>
         </bf:WYSIWYGEditor>
-        <p>Changed text: <asp:Label ID="Result" runat="server" /></p>
+        <p>Changed text: <asp:Label ID="Result" runat="server" EnableViewState="false" /></p>
 
         <h2>Quick editor, text from data</h2>
         <bf:WYSIWYGEditor ID="Quick" runat="server" EditorType="Quick" Height="150px" DataSourceID="Notes" DataTextField="text" />
