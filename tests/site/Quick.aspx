@@ -1,0 +1,5 @@
+<%@ Page %>
+<html>
+<head runat="server"><title>Quick</title></head>
+<body><form id="Form1" runat="server"><bf:WYSIWYGEditor ID="Editor1" runat="server" EditorType="Quick" Text="<b>q</b>" /></form></body>
+</html>
