@@ -13,7 +13,7 @@ Xvfb -displayfd 3 -screen 0 1280x1024x24 3>"$run/display" 2>/dev/null &
 xvfb=$!
 PORT=$port example/start.sh "/t/:$PWD/tests/site/" >"$run/site.log" 2>&1 &
 site=$!
-trap 'kill $site $xvfb 2>/dev/null; wait $site 2>/dev/null; rm -rf "$run"' EXIT
+trap 'kill $site $xvfb 2>/dev/null || true; wait $site 2>/dev/null || true; rm -rf "$run"' EXIT
 for _ in $(seq 300); do
     [ -s "$run/display" ] && curl -sf -o /dev/null "http://127.0.0.1:$port/t/Advanced.aspx" && break
     sleep 1

@@ -40,7 +40,7 @@ fastcgi-mono-server4 /applications="$apps" /socket=tcp:127.0.0.1:$((port + 1)) &
 fastcgi=$!
 nginx -c "$run/nginx.conf" &
 nginx=$!
-trap 'kill $fastcgi $nginx 2>/dev/null; rm -rf "$run"' EXIT
+trap 'kill $fastcgi $nginx 2>/dev/null || true; rm -rf "$run"' EXIT
 trap 'exit 130' INT TERM
 echo "Serving http://127.0.0.1:$port/"
 wait $nginx
