@@ -78,7 +78,7 @@ Public Class DesignEditorTests
         Dim tabEditor As UITypeEditor = EditorOf(editor, "ToolbarTabs")
         Dim entry As New GridEntry(editor)
         WhenShown(Function(f) TypeOf f Is FrmTabBuilder, Sub(f)
-                                                               CType(f.Controls("ToolMain"), ToolStrip).Items("BtnAddTab").PerformClick()
+                                                               Tool(f, "BtnAddTab")
                                                                Click(f, "BtnOK")
                                                            End Sub)
         Dim edited As List(Of ISTab) = tabEditor.EditValue(entry, entry, editor.ToolbarTabs)
@@ -108,7 +108,7 @@ Public Class DesignEditorTests
             Assert.Equal({"grpEdit", "grpFont", "grpPara", "grpPage"}, tabs(0).Groups.Select(Function(g) g.Id))
             Assert.Equal({"grpObjects", "grpLinks", "grpTables", "grpStyles"}, tabs(1).Groups.Select(Function(g) g.Id))
             Assert.Equal({"Table", "BRK", "Guidelines"}, tabs(1).Groups(2).Buttons)
-            Assert.Equal(2, CType(f.Controls("TVTabs"), TreeView).Nodes.Count)
+            Assert.Equal(2, Tree(f).Nodes.Count)
         End Using
     End Sub
 End Class

@@ -31,6 +31,15 @@ Public Module Dialogs
         CType(f.Controls(name), Button).PerformClick()
     End Sub
 
+    ''' <summary>Clicks a tool strip button of the tab builder.</summary>
+    Public Sub Tool(ByVal f As Form, ByVal name As String)
+        CType(f.Controls("ToolMain"), ToolStrip).Items(name).PerformClick()
+    End Sub
+
+    Public Function Tree(ByVal f As Form) As TreeView
+        Return CType(f.Controls("TVTabs"), TreeView)
+    End Function
+
     Public Function Items(ByVal f As Form, ByVal name As String) As String()
         Return CType(f.Controls(name), ListBox).Items.Cast(Of String)().ToArray()
     End Function

@@ -8,14 +8,6 @@ Public Class TabBuilderTests
         Return New List(Of ISTab) From {home, New ISTab("tabMore", "More")}
     End Function
 
-    Private Shared Sub Tool(ByVal f As Form, ByVal name As String)
-        CType(f.Controls("ToolMain"), ToolStrip).Items(name).PerformClick()
-    End Sub
-
-    Private Shared Function Tree(ByVal f As Form) As TreeView
-        Return CType(f.Controls("TVTabs"), TreeView)
-    End Function
-
     <Fact>
     Public Sub TreeShowsTabsGroupsAndButtons()
         Using f As New FrmTabBuilder(New WYSIWYGEditor(), Layout())
