@@ -33,10 +33,6 @@
         </bf:WYSIWYGEditor>
         <p>Changed text: <asp:Label ID="Result" runat="server" EnableViewState="false" /></p>
 
-        <h2>Quick editor, text from data</h2>
-        <bf:WYSIWYGEditor ID="Quick" runat="server" EditorType="Quick" Height="150px" DataSourceID="Notes" DataTextField="text" />
-        <asp:XmlDataSource ID="Notes" runat="server" DataFile="~/notes.xml" />
-
         <p><input type="submit" value="Save" /></p>
     </form>
 </body>

@@ -23,6 +23,7 @@ http {
     uwsgi_temp_path $run/uwsgi;
     scgi_temp_path $run/scgi;
     include /etc/nginx/mime.types;
+    charset utf-8;
     server {
         listen 127.0.0.1:$port;
         root $here;

@@ -65,25 +65,33 @@ Public Class PageTests
         Next
     End Sub
 
-    Private Shared Function PostBack(ByVal page As String, ByVal advanced As String) As String
+    Private Shared Function PostBack(ByVal path As String, ByVal page As String, ByVal editor As String, ByVal text As String) As String
         Dim form As New NameValueCollection()
         For Each m As Match In Regex.Matches(page, "<input type=""hidden"" name=""(__\w+)"" id=""\w+"" value=""([^""]*)""")
             form(m.Groups(1).Value) = m.Groups(2).Value
         Next
-        form("Advanced") = advanced
-        form("Quick") = WebUtility.HtmlDecode(Regex.Match(page, "id=""Quick"">([^<]*)<").Groups(1).Value)
-        Return Fetch("/Default.aspx", form:=form)
+        form(editor) = text
+        Return Fetch(path, form:=form)
     End Function
 
     <Fact>
     Public Sub PostedChangeSetsTextAndRaisesTextChanged()
-        Dim page As String = PostBack(Fetch("/Default.aspx"), "<p>changed & saved</p>")
+        Using response As WebResponse = WebRequest.Create(Site & "/Default.aspx").GetResponse()
+            Assert.Contains("charset=utf-8", response.ContentType)
+        End Using
+        Dim page As String = PostBack("/Default.aspx", Fetch("/Default.aspx"), "Advanced", "<p>changed & saved</p>")
         Assert.Contains("<span id=""Result"">&lt;p&gt;changed &amp; saved&lt;/p&gt;</span>", page)
         Assert.Contains("id=""Advanced"">&lt;p&gt;changed &amp; saved&lt;/p&gt;</textarea>", page)
 
         ' Posting the same text again raises nothing.
-        page = PostBack(page, "<p>changed & saved</p>")
+        page = PostBack("/Default.aspx", page, "Advanced", "<p>changed & saved</p>")
         Assert.Contains("<span id=""Result""></span>", page)
+    End Sub
+
+    <Fact>
+    Public Sub BoundQuickEditorKeepsThePostedText()
+        Dim page As String = PostBack("/Quick.aspx", Fetch("/Quick.aspx"), "Quick", "<p>edited</p>")
+        Assert.Contains("id=""Quick"">&lt;p&gt;edited&lt;/p&gt;</textarea>", page)
     End Sub
 
     <Fact>
