@@ -23,7 +23,7 @@ Public Class EditingStyle
         End Set
     End Property
 
-   Private _showInSelector As Boolean
+   Private _showInSelector As Boolean = True
    <NotifyParentProperty(True), DefaultValue(True)> _
            Public Property ShowInSelector() As Boolean
         Get

@@ -31,7 +31,7 @@ Public Class PageTests
         Assert.Contains("var oEdit_Editor1 = new InnovaEditor(""oEdit_Editor1"");", page)
         Assert.Contains(".groups=[[""grpEdit"",""Edit"",[""Bold"",""Italic""]]];oEdit_Editor1.tabs=[[""tabHome"",""Home"",[""grpEdit""]]];", page)
         Assert.Contains(".arrCustomButtons=[[""Snippets"",""act()"",""Tip"",""s.gif"", 0,[[""Sign"",""sign()"",""Signature""]]]];", page)
-        Assert.Contains(".arrStyle=[["".note"",false,""Note"",""color:red""]];", page)
+        Assert.Contains(".arrStyle=[["".note"",false,""Note"",""color:red""],["".plain"",true,""Plain"",""""]];", page)
         Assert.Contains(".arrCustomTag=[[""Name"",""{%name%}""]];", page)
         Assert.Contains(".customDialog=[[""Gallery"",""gallery.aspx""]];", page)
         Assert.Contains(".btnBold=false;", page)

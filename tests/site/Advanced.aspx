@@ -14,7 +14,8 @@
             <DropDownItems><bf:CustomDropDownItem Name="Sign" Action="sign()" Text="Signature" /></DropDownItems>
         </bf:CustomButton>
     </ToolbarCustomButtons>
-    <EditingStyles><bf:EditingStyle Rule=".note" ShowInSelector="false" Caption="Note" CssText="color:red" /></EditingStyles>
+    <EditingStyles><bf:EditingStyle Rule=".note" ShowInSelector="false" Caption="Note" CssText="color:red" />
+        <bf:EditingStyle Rule=".plain" Caption="Plain" /></EditingStyles>
     <CustomTags><bf:Param Name="Name" Value="{%name%}" /></CustomTags>
     <CustomDialogs><bf:Param Name="Gallery" Value="gallery.aspx" /></CustomDialogs>
 </bf:WYSIWYGEditor>
