@@ -2740,7 +2740,7 @@ Public Class WYSIWYGEditor
         ' The iframe document is assembled from DocType, the optional stylesheet link and inline
         ' style, and the textarea's decoded value, which is read back from the page so the markup
         ' does not have to be escaped again for the script string.
-        ctrlspace += "  sPreloadHTML=""" & DocType & "<html><head>" & sCss & sCssText & "</head><body contentEditable=true>"" + sPreloadHTML + ""</body></html>"";"
+        ctrlspace += "  sPreloadHTML=""" & (DocType & "<html><head>" & sCss & sCssText).Replace("\", "\\").Replace("""", "\""") & "</head><body contentEditable=true>"" + sPreloadHTML + ""</body></html>"";"
         ctrlspace += "  var edtFrame = document.getElementById('idContent" & sName & "').contentWindow;"
         ' document.open with "replace" writes the new document over the iframe's blank page.
         ctrlspace += "  var oDoc=edtFrame.document.open(""text/html"",""replace"");"
@@ -2832,7 +2832,7 @@ Public Class WYSIWYGEditor
             sCssText = "<style>" & CssText & "</style>"
         End If
 
-        ctrlspace += "  sPreloadHTML=""" & DocType & "<html><head>" & sCss & sCssText & "</head><body>"" + sPreloadHTML + ""</body></html>"";"
+        ctrlspace += "  sPreloadHTML=""" & (DocType & "<html><head>" & sCss & sCssText).Replace("\", "\\").Replace("""", "\""") & "</head><body>"" + sPreloadHTML + ""</body></html>"";"
 
         ctrlspace += "  var editDoc = document.getElementById('idContent" & sName & "').contentWindow; "
         ctrlspace += "  editDoc.document.open(""text/html"",""replace"");"

@@ -61,6 +61,8 @@ Public Class PageTests
         For Each page As String In {ie, other}
             Assert.Contains("<textarea style='display:none' name=""Editor1"" id=""Editor1"">&lt;b&gt;q&lt;/b&gt;</textarea>", page)
             Assert.Contains("function _editing_finished()", page)
+            ' The doctype's quotes are escaped in the script string.
+            Assert.Contains("sPreloadHTML=""<!DOCTYPE HTML PUBLIC \""-//W3C//DTD HTML 4.01//EN\""><html><head></head><body", page)
             Assert.Contains("_editing_finished();" & vbLf & "return true;", page.Replace(vbCrLf, vbLf))
         Next
     End Sub
