@@ -242,9 +242,9 @@ Public Class WYSIWYGEditor
 
 
     ''' <summary>
-    ''' The starting width comes from New; this attribute governs designer serialization only.
+    ''' The starting width comes from New, and this attribute names the same 700px for designer serialization.
     ''' </summary>
-    <DefaultValue(GetType(Unit), "620px")> _
+    <DefaultValue(GetType(Unit), "700px")> _
     Public Overrides Property Width() As Unit
         Get
             Return MyBase.Width
@@ -2988,7 +2988,7 @@ Public Class WYSIWYGEditor
 
     ''' <summary>
     ''' These are the sizes a new editor actually starts with. The DefaultValue attributes on Width
-    ''' and Height only tell the designer which values to leave out of the markup.
+    ''' and Height name the same sizes, so the designer leaves only other values out of the markup.
     ''' </summary>
     Public Sub New()
         Dim w = New Unit("700px")
