@@ -163,6 +163,7 @@ Public Class FrmButtonList
             If indx > -1 Then
                 lsSelected.Items.Insert(indx + 1, st)
                 lsSelected.SetSelected(indx + 1, True)
+                indx += 1
             Else 'add to end
                 lsSelected.Items.Add(st)
                 lsSelected.SetSelected(lsSelected.Items.IndexOf(st), True)
@@ -183,7 +184,7 @@ Public Class FrmButtonList
 
     Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
         Dim selItems As ListBox.SelectedObjectCollection = Me.lsSelected.SelectedItems
-        Dim removed As New ArrayList
+        Dim removed As New ArrayList(Me.lsSelected.SelectedIndices)
         Dim st As String
 
         lsSelected.BeginUpdate()
@@ -191,15 +192,14 @@ Public Class FrmButtonList
             st = CType(o, String)
             ' Markers are not returned, as the available list always offers them.
             If st <> BREAK And st <> SEPARATOR Then lsAvailable.Items.Add(st)
-            removed.Add(st)
         Next
         Me.lsSelected.EndUpdate()
 
         Me.lsAvailable.BeginUpdate()
         ' Removal waits until after the loop because selItems enumerates lsSelected's own
-        ' selection.
-        For Each s As String In removed
-            Me.lsSelected.Items.Remove(s)
+        ' selection. It goes by index, from the last, as a marker may be in the list more than once.
+        For i As Integer = removed.Count - 1 To 0 Step -1
+            Me.lsSelected.Items.RemoveAt(removed(i))
         Next
         Me.lsAvailable.EndUpdate()
     End Sub
@@ -256,7 +256,7 @@ Public Class FrmButtonList
             lsSelected.SetSelected(indx + 1, True)
         Else 'add to end
             lsSelected.Items.Add(btn)
-            lsSelected.SetSelected(lsSelected.Items.IndexOf(btn), True)
+            lsSelected.SetSelected(lsSelected.Items.Count - 1, True)
         End If
         Me.lsSelected.EndUpdate()
     End Sub

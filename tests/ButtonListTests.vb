@@ -68,6 +68,14 @@ Public Class ButtonListTests
             Assert.Equal({"Bold", "BRK"}, f.GetSelectedButtons())
             Assert.Contains("Italic", Items(f, "lsAvailable"))
             Assert.DoesNotContain(SEPARATOR, Items(f, "lsAvailable"))
+
+            ' Of two separators, the selected one goes.
+            SelectOnly(f, "lsSelected", "Bold")
+            Click(f, "btnAddSeparator")
+            SelectOnly(f, "lsSelected", BREAK)
+            Click(f, "btnAddSeparator")
+            Click(f, "btnRemove")
+            Assert.Equal({"Bold", "|", "BRK"}, f.GetSelectedButtons())
         End Using
     End Sub
 End Class
