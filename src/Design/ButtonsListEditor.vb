@@ -40,6 +40,7 @@ Class ButtonsListEditor
                 If re = DialogResult.OK Then
                     value = fbl.GetSelectedButtons()
                 End If
+                fbl.Dispose()
 
             End If
         End If

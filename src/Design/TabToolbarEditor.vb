@@ -27,6 +27,7 @@ Class TabToolbarEditor
                     ' an OK result replaces the value.
                     context.OnComponentChanged()
                 End If
+                fs.Dispose()
 
             End If
         End If
