@@ -2225,28 +2225,27 @@ Public Class WYSIWYGEditor
         ' tabs=[["tabHome","Home",["grpEdit"]]].
         If ToolbarTabs.Count > 0 Then
             Dim tbTab As String = ""
-            Dim tbGroup As String = ""
-            Dim tbButton As String = ""
-            Dim tbDropDowns As Object = ""
+            Dim tbGroups As String = ""
+            Dim tbGroupIds As String = ""
 
             For Each sTab As ISTab In ToolbarTabs
                 If tbTab <> "" Then tbTab += ","
                 tbTab += "[""" & sTab.Id & ""","
                 tbTab += """" & sTab.Text & ""","
-                ' The id list is reset for each tab, while tbButton keeps growing across all tabs.
-                tbDropDowns = ""
+                ' The id list is reset for each tab, while tbGroups keeps growing across all tabs.
+                tbGroupIds = ""
                 For Each sGroup As ISGroup In sTab.Groups
-                    If tbDropDowns <> "" Then tbDropDowns += ","
-                    tbDropDowns = tbDropDowns & """" & sGroup.Id & """"
-                    If tbButton <> "" Then tbButton += ","
-                    tbButton += "[""" & sGroup.Id & ""","
-                    tbButton += """" & sGroup.Text & ""","
-                    tbButton += "[""" & Join(sGroup.Buttons, """,""") & """]]"
+                    If tbGroupIds <> "" Then tbGroupIds += ","
+                    tbGroupIds = tbGroupIds & """" & sGroup.Id & """"
+                    If tbGroups <> "" Then tbGroups += ","
+                    tbGroups += "[""" & sGroup.Id & ""","
+                    tbGroups += """" & sGroup.Text & ""","
+                    tbGroups += "[""" & Join(sGroup.Buttons, """,""") & """]]"
                 Next
-                tbTab = tbTab & "[" & tbDropDowns & "]" & "]"
+                tbTab = tbTab & "[" & tbGroupIds & "]" & "]"
             Next
-            tbButton = "[" & tbButton & "];"
-            ctrlspace += "oEdit_" & Me.UniqueID & ".groups=" & tbButton
+            tbGroups = "[" & tbGroups & "];"
+            ctrlspace += "oEdit_" & Me.UniqueID & ".groups=" & tbGroups
             tbTab = "[" & tbTab & "];"
             ctrlspace += "oEdit_" & Me.UniqueID & ".tabs=" & tbTab
         End If
@@ -2894,11 +2893,11 @@ Public Class WYSIWYGEditor
     ''' <summary>
     ''' Walks up the parents until it reaches the Page. The type is matched by its full name, so no
     ''' compile-time reference to the UpdatePanel type is needed, but only that exact type is found
-    ''' and subclasses are not. The result is a boxed Boolean.
+    ''' and subclasses are not.
     ''' </summary>
-    Private Function IsInUpdatePanel()
+    Private Function IsInUpdatePanel() As Boolean
         Dim ctrlParent As System.Web.UI.Control
-        Dim ret As Object = False
+        Dim ret As Boolean = False
         ctrlParent = Me.Parent
         While ctrlParent IsNot Me.Page
             If ctrlParent.GetType.ToString = "System.Web.UI.UpdatePanel" Then
@@ -2972,14 +2971,11 @@ Public Class WYSIWYGEditor
         MyBase.PerformDataBinding(data)
         If (Not data Is Nothing) Then
             If DataTextField <> "" Then
-                Dim _curValue As String, _dataValue As Object
-                _dataValue = DataTextField
                 ' Every row overwrites Text, so the last row's field value wins. An empty result
                 ' or a null data argument leaves Text as it was, and so does an empty
                 ' DataTextField.
                 For Each dataItem As Object In data
-                    _curValue = DataBinder.GetPropertyValue(dataItem, _dataValue, Nothing)
-                    Text = _curValue
+                    Text = DataBinder.GetPropertyValue(dataItem, DataTextField, Nothing)
                 Next
             End If
         End If
@@ -2991,11 +2987,8 @@ Public Class WYSIWYGEditor
     ''' and Height name the same sizes, so the designer leaves only other values out of the markup.
     ''' </summary>
     Public Sub New()
-        Dim w = New Unit("700px")
-        MyBase.Width = w
-
-        Dim h = New Unit("300px")
-        MyBase.Height = h
+        MyBase.Width = New Unit("700px")
+        MyBase.Height = New Unit("300px")
     End Sub
 
 End Class
