@@ -296,13 +296,10 @@ Public Class FrmButtonList
     ''' </summary>
     Public Sub DiffAvailableButtons(ByVal diff As String())
         Dim av As String() = AvailableButtons
-        ' Array.IndexOf returns the lower bound minus one when nothing matches, so for a
-        ' zero-based array nlb is 0 - 1 = -1.
-        Dim nlb As Integer = LBound(av) - 1
         Dim al As New ArrayList(av)
 
         For Each s As String In diff
-            If System.Array.IndexOf(av, s) <> nlb Then
+            If System.Array.IndexOf(av, s) <> -1 Then
                 al.Remove(s)
             End If
         Next
