@@ -244,13 +244,13 @@ Public Class FrmTabBuilder
             ind = tn.Index
             If ind = 0 Then Return
             ind -= 1
-            Dim tab As TreeNode = tn.Parent
-            Dim t As ISTab = CType(tab.Tag, ISTab)
+            Dim tabNode As TreeNode = tn.Parent
+            Dim tab As ISTab = CType(tabNode.Tag, ISTab)
             Dim gr As ISGroup = CType(tn.Tag, ISGroup)
-            t.Groups.Remove(gr)
-            t.Groups.Insert(ind, gr)
-            tab.Nodes.Remove(tn)
-            tab.Nodes.Insert(ind, tn)
+            tab.Groups.Remove(gr)
+            tab.Groups.Insert(ind, gr)
+            tabNode.Nodes.Remove(tn)
+            tabNode.Nodes.Insert(ind, tn)
             TVTabs.SelectedNode = tn
         Else
             ind = tn.Index
@@ -290,13 +290,13 @@ Public Class FrmTabBuilder
         ElseIf TypeOf (tn.Tag) Is ISGroup Then
             ind = tn.Index
             ind += 1
-            Dim tab As TreeNode = tn.Parent
-            Dim t As ISTab = CType(tab.Tag, ISTab)
+            Dim tabNode As TreeNode = tn.Parent
+            Dim tab As ISTab = CType(tabNode.Tag, ISTab)
             Dim gr As ISGroup = CType(tn.Tag, ISGroup)
-            t.Groups.Remove(gr)
-            t.Groups.Insert(ind, gr)
-            tab.Nodes.Remove(tn)
-            tab.Nodes.Insert(ind, tn)
+            tab.Groups.Remove(gr)
+            tab.Groups.Insert(ind, gr)
+            tabNode.Nodes.Remove(tn)
+            tabNode.Nodes.Insert(ind, tn)
             TVTabs.SelectedNode = tn
         Else
             ind = tn.Index
