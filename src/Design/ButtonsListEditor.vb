@@ -19,11 +19,11 @@ Class ButtonsListEditor
                  
                 ' The instance is the editor in its own grid, or an ISGroup in the tab builder's grid,
                 ' which offers no custom buttons.
-                Dim toolbar As WYSIWYGEditor = TryCast(context.Instance, WYSIWYGEditor)
+                Dim editor As WYSIWYGEditor = TryCast(context.Instance, WYSIWYGEditor)
                 Dim names As New ArrayList()
 
-                If toolbar IsNot Nothing Then
-                    For Each b As CustomButton In toolbar.ToolbarCustomButtons
+                If editor IsNot Nothing Then
+                    For Each b As CustomButton In editor.ToolbarCustomButtons
                         names.Add(b.Name)
                     Next
                 End If

@@ -15,19 +15,19 @@ Class TabToolbarEditor
             Dim editorService As IWindowsFormsEditorService = DirectCast(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
 
             If Not (editorService Is Nothing) Then
-                Dim toolbar As WYSIWYGEditor = DirectCast(context.Instance, WYSIWYGEditor)
+                Dim editor As WYSIWYGEditor = DirectCast(context.Instance, WYSIWYGEditor)
                 ' The current value must be a List(Of ISTab) or Nothing, or the cast throws.
-                Dim fs As New FrmTabBuilder(toolbar, DirectCast(value, List(Of ISTab)))
-                fs.StartPosition = FormStartPosition.CenterParent
+                Dim ftb As New FrmTabBuilder(editor, DirectCast(value, List(Of ISTab)))
+                ftb.StartPosition = FormStartPosition.CenterParent
 
-                Dim re As DialogResult = fs.ShowDialog()
+                Dim re As DialogResult = ftb.ShowDialog()
                 If re = DialogResult.OK Then
-                    value = fs.Tabs
+                    value = ftb.Tabs
                     ' Raising ComponentChanged tells the designer the control was modified; only
                     ' an OK result replaces the value.
                     context.OnComponentChanged()
                 End If
-                fs.Dispose()
+                ftb.Dispose()
 
             End If
         End If
